@@ -1,0 +1,26 @@
+Namespace Codecs
+
+    Friend Class EncoderOptionsHost
+        Implements Formats.IEncoderOptions
+
+        Private _Format As BitDepth = BitDepth.Bpp32
+
+        Public Property Format() As BitDepth
+            Get
+                Return _Format
+            End Get
+            Set(ByVal value As BitDepth)
+                _Format = value
+            End Set
+        End Property
+
+        Public Event OptionsChanged As Formats.IEncoderOptions.OptionsChangedEventHandler Implements Formats.IEncoderOptions.OptionsChanged
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal depth As BitDepth)
+            _Format = depth
+        End Sub
+    End Class
+End Namespace
