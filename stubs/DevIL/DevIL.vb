@@ -5,6 +5,7 @@ Namespace DevIL
     Public NotInheritable Class DevIL
 
         Private Const IL_COLOUR_INDEX As Integer = &H1900
+        Private Const IL_RGBA As Integer = &H1908
         Private Const IL_BGRA As Integer = &H80E1
         Private Const IL_UNSIGNED_BYTE As Integer = &H1401
         Private Const IL_PAL_BGRA32 As Integer = &H406
@@ -31,6 +32,7 @@ Namespace DevIL
         Private Declare Ansi Function ilLoadPal Lib "libIL.so.1" (ByVal fileName As String) As <MarshalAs(UnmanagedType.U1)> Boolean
         Private Declare Ansi Function ilSaveImage Lib "libIL.so.1" (ByVal fileName As String) As <MarshalAs(UnmanagedType.U1)> Boolean
         Private Declare Ansi Function ilConvertImage Lib "libIL.so.1" (ByVal format As Integer, ByVal type As Integer) As <MarshalAs(UnmanagedType.U1)> Boolean
+        Private Declare Ansi Sub ilRegisterOrigin Lib "libIL.so.1" (ByVal origin As Integer)
         Private Declare Ansi Function ilConvertPal Lib "libIL.so.1" (ByVal format As Integer) As <MarshalAs(UnmanagedType.U1)> Boolean
         Private Declare Ansi Function ilTexImage Lib "libIL.so.1" (ByVal width As Integer, ByVal height As Integer, ByVal depth As Integer, ByVal channels As Byte, ByVal format As Integer, ByVal type As Integer, ByVal data As Byte()) As <MarshalAs(UnmanagedType.U1)> Boolean
 
@@ -87,18 +89,19 @@ Namespace DevIL
             Dim height As Integer = bitmap.Height
             Dim data(width * height * 4 - 1) As Byte
             Dim bits As BitmapData = bitmap.LockBits(New Rectangle(0, 0, width, height), ImageLockMode.ReadOnly, PixelFormat.Format32bppArgb)
-            ' A new libIL image starts at the lower left: its first row is the bottom one.
             For y As Integer = 0 To height - 1
-                Marshal.Copy(IntPtr.Add(bits.Scan0, (height - 1 - y) * bits.Stride), data, y * width * 4, width * 4)
+                Marshal.Copy(IntPtr.Add(bits.Scan0, y * bits.Stride), data, y * width * 4, width * 4)
             Next
             bitmap.UnlockBits(bits)
             SyncLock Gate
                 Dim id As Integer = NewImage()
                 Try
                     If Not ilTexImage(width, height, 1, 4, IL_BGRA, IL_UNSIGNED_BYTE, data) Then Return False
-                    ' A palette file holds the palette of libIL's own colour-index conversion.
-                    If IO.Path.GetExtension(path).ToLowerInvariant() = ".pal" AndAlso Not ilConvertImage(IL_COLOUR_INDEX, IL_UNSIGNED_BYTE) Then Return False
-                    Return ilSaveImage(path)
+                    ilRegisterOrigin(IL_ORIGIN_UPPER_LEFT)
+                    ' A palette file holds the palette of libIL's own colour-index conversion; the
+                    ' other writers get RGBA, which the raw writer stores as it is.
+                    Dim palette As Boolean = IO.Path.GetExtension(path).ToLowerInvariant() = ".pal"
+                    Return ilConvertImage(If(palette, IL_COLOUR_INDEX, IL_RGBA), IL_UNSIGNED_BYTE) AndAlso ilSaveImage(path)
                 Finally
                     ilDeleteImages(1, id)
                 End Try
