@@ -1,12 +1,12 @@
 Namespace Codecs
 Friend Class EncoderOptionsData
-    Implements Formats.IEncoderOptions
+    Implements Formats.Core.IEncoderOptions
 
     Private _Quantization As QualityLevel = QualityLevel.Low
     Private _TransparentColor As Color = Color.White
     Private _UseTransparency As Boolean = False
     Private _ColorCount As Integer = 256
-    Public Event OptionsChanged() Implements Formats.IEncoderOptions.OptionsChanged
+    Public Event OptionsChanged() Implements Formats.Core.IEncoderOptions.OptionsChanged
     Public Property Quantization() As QualityLevel
         Get
             Return _Quantization

@@ -1,9 +1,9 @@
 Namespace Codecs
 
     Friend Class EncoderOptionsHost
-        Implements Formats.IEncoderOptions
+        Implements Formats.Core.IEncoderOptions
 
-        Private _Format As BitDepth = BitDepth.Bpp32
+        Private _Format As BitDepth = BitDepth.Bits32
 
         Public Property Format() As BitDepth
             Get
@@ -14,7 +14,7 @@ Namespace Codecs
             End Set
         End Property
 
-        Public Event OptionsChanged As Formats.IEncoderOptions.OptionsChangedEventHandler Implements Formats.IEncoderOptions.OptionsChanged
+        Public Event OptionsChanged As Formats.Core.IEncoderOptions.OptionsChangedEventHandler Implements Formats.Core.IEncoderOptions.OptionsChanged
 
         Public Sub New()
         End Sub

@@ -1,7 +1,7 @@
 Namespace Codecs
 
   Friend Class TifEncoderOptions
-    Implements Formats.IEncoderOptions
+    Implements Formats.Core.IEncoderOptions
 
     Private mBitDepth As BitDepth = Codecs.BitDepth.Bits24
     Private mCompression As TiffCompression = Codecs.TiffCompression.None
@@ -25,7 +25,7 @@ Namespace Codecs
       End Set
     End Property
 
-    Public Event OptionsChanged() Implements Formats.IEncoderOptions.OptionsChanged
+    Public Event OptionsChanged() Implements Formats.Core.IEncoderOptions.OptionsChanged
 
     Public Sub New()
     End Sub

@@ -14,6 +14,7 @@ Namespace Codecs
     End Enum
 
     Friend Enum TiffCompression
+        None = 1
         Group3 = 3
         Group4 = 4
         Huffman = 2

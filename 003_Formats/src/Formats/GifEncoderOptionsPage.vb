@@ -11,14 +11,14 @@ Public Class GifEncoderOptionsPage
         _IsChanging = True
 
         Select Case _CurrentOptions.ColorCount
-            Case 2 : Me.UceMaxColors.SelectedIndex = 0
-            Case 4 : Me.UceMaxColors.SelectedIndex = 1
-            Case 8 : Me.UceMaxColors.SelectedIndex = 2
-            Case 16 : Me.UceMaxColors.SelectedIndex = 3
-            Case 32 : Me.UceMaxColors.SelectedIndex = 4
-            Case 64 : Me.UceMaxColors.SelectedIndex = 5
-            Case 128 : Me.UceMaxColors.SelectedIndex = 6
-            Case 256 : Me.UceMaxColors.SelectedIndex = 7
+            Case 2 : Me.UceMaxColors.SelectedIndex = 7
+            Case 4 : Me.UceMaxColors.SelectedIndex = 6
+            Case 8 : Me.UceMaxColors.SelectedIndex = 5
+            Case 16 : Me.UceMaxColors.SelectedIndex = 4
+            Case 32 : Me.UceMaxColors.SelectedIndex = 3
+            Case 64 : Me.UceMaxColors.SelectedIndex = 2
+            Case 128 : Me.UceMaxColors.SelectedIndex = 1
+            Case 256 : Me.UceMaxColors.SelectedIndex = 0
         End Select
 
         Select Case _CurrentOptions.Quantization

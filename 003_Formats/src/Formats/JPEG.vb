@@ -14,31 +14,31 @@ Public Class Jpeg
         Return ImageHelpers.LoadImage(Filename)
     End Function
 
-    Public ReadOnly Property DefaultExtension() As String Implements Formats.IFormat.DefaultExtension
+    Public ReadOnly Property DefaultExtension() As String Implements Formats.Core.IFormat.DefaultExtension
         Get
             Return ".jpg"
         End Get
     End Property
 
-    Public ReadOnly Property Description() As String Implements Formats.IFormat.Description
+    Public ReadOnly Property Description() As String Implements Formats.Core.IFormat.Description
         Get
             Return "JPEG Encoder/Decoder"
         End Get
     End Property
 
-    Public ReadOnly Property Extensions() As String Implements Formats.IFormat.Extensions
+    Public ReadOnly Property Extensions() As String Implements Formats.Core.IFormat.Extensions
         Get
             Return "*.jpg;*.jpeg;*.jpe"
         End Get
     End Property
 
-    Public ReadOnly Property Name() As String Implements Formats.IFormat.Name
+    Public ReadOnly Property Name() As String Implements Formats.Core.IFormat.Name
         Get
             Return "Jpeg"
         End Get
     End Property
 
-    Public Function Encode(ByVal Filename As String, ByVal Image As System.Drawing.Image) As Boolean Implements Formats.IEncoder.Encode
+    Public Function Encode(ByVal Filename As String, ByVal Image As System.Drawing.Image) As Boolean Implements Formats.Core.IEncoder.Encode
 
         Try
             Dim eParams As New EncoderParameters(1)
@@ -51,44 +51,44 @@ Public Class Jpeg
         End Try
     End Function
     Dim _EncoderOptions As New JpegEncoderOptions
-    Public ReadOnly Property EncoderOptions() As Formats.IEncoderOptions Implements Formats.IEncoder.EncoderOptions
+    Public ReadOnly Property EncoderOptions() As Formats.Core.IEncoderOptions Implements Formats.Core.IEncoder.EncoderOptions
         Get
             Return _EncoderOptions
         End Get
     End Property
     Dim _EncoderOptionsPage As New JpegEncoderOptionsPage()
-    Public ReadOnly Property EncoderOptionsPage() As System.Windows.Forms.UserControl Implements Formats.IEncoder.EncoderOptionsPage
+    Public ReadOnly Property EncoderOptionsPage() As System.Windows.Forms.UserControl Implements Formats.Core.IEncoder.EncoderOptionsPage
         Get
             _EncoderOptionsPage.Prepare(_EncoderOptions)
             Return _EncoderOptionsPage
         End Get
     End Property
 
-    Public ReadOnly Property HasOptions() As Boolean Implements Formats.IEncoder.HasOptions
+    Public ReadOnly Property HasOptions() As Boolean Implements Formats.Core.IEncoder.HasOptions
         Get
             Return True
         End Get
     End Property
 
-    Public ReadOnly Property SupportsAlphaTransparency() As Boolean Implements Formats.IEncoder.SupportsAlphaTransparency
+    Public ReadOnly Property SupportsAlphaTransparency() As Boolean Implements Formats.Core.IEncoder.SupportsAlphaTransparency
         Get
             Return False
         End Get
     End Property
 
-    Public ReadOnly Property SupportsIndexTransparency() As Boolean Implements Formats.IEncoder.SupportsIndexTransparency
+    Public ReadOnly Property SupportsIndexTransparency() As Boolean Implements Formats.Core.IEncoder.SupportsIndexTransparency
         Get
             Return False
         End Get
     End Property
 
-    Public ReadOnly Property IsLayered() As Boolean Implements Formats.IEncoder.IsLayered
+    Public ReadOnly Property IsLayered() As Boolean Implements Formats.Core.IEncoder.IsLayered
         Get
             Return False
         End Get
     End Property
 
-    Public ReadOnly Property IsVector() As Boolean Implements Formats.IEncoder.IsVector
+    Public ReadOnly Property IsVector() As Boolean Implements Formats.Core.IEncoder.IsVector
         Get
             Return False
         End Get

@@ -45,8 +45,8 @@ Namespace Formats
         Dim ep As New EncoderParameters(1)
         Select Case mEileEncoderOptions.Format
           Case Codecs.BitDepth.Bits8
-            Dim quantizer As New PngQuant.ImageQuantization(255, 8)
-            mImage = quantizer.ProcessImage(Image)
+            Dim quantizer As New Quantizers.ColorQuantizer(255, 8)
+            mImage = quantizer.Quantize(Image)
           Case Codecs.BitDepth.Bits24
             mImage = New Bitmap(Image.Width, Image.Height, PixelFormat.Format24bppRgb)
             CType(mImage, Bitmap).SetResolution(Image.HorizontalResolution, Image.VerticalResolution)

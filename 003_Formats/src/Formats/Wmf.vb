@@ -4,7 +4,7 @@ Public Class Wmf
 
     Public Function Decode(ByVal Filename As String) As System.Drawing.Image Implements IDecoder.Decode
         Try
-            Return New Bitmap(Filename)
+            Return New Bitmap(Image.FromFile(Filename))
         Catch
             Return Nothing
         End Try
