@@ -66,18 +66,17 @@ namespace ShellHelper
                     }
                     continue;
                 }
-                // A leaf placed straight on the shell's own menu is inserted as an empty popup at
-                // its Location rather than as a command, so it gets no ID in hsIDCommand and
-                // clicking it does nothing.
+                // A leaf placed straight on the shell's own menu is inserted as a command at its
+                // Location, its ID registered in hsIDCommand so that clicking it runs its Click.
                 if (this.roolIntPtr == parentMenu.handle)
                 {
-                    Win32.HMenu menu2 = Win32.CreatePopupMenu();
-                    Win32.InsertMenu(parentMenu, items.Location, Win32.MenuFlags.MF_BYPOSITION, menu2.handle, items.Text);
-                    items.Container = menu2;
+                    this.hsIDCommand.Add(items.Location, items);
+                    Win32.InsertMenu(parentMenu, items.Location, Win32.MenuFlags.MF_BYPOSITION, (IntPtr) (items.Location + this.basePosition), items.Text);
+                    items.Container = parentMenu;
                     if (items.Icon != null)
                     {
                         Bitmap bitmap2 = items.Icon;
-                        Win32.SetMenuItemBitmaps(items.Parent.Container, items.Location, Win32.MenuFlags.MF_BYPOSITION, bitmap2.GetHbitmap(), bitmap2.GetHbitmap());
+                        Win32.SetMenuItemBitmaps(parentMenu, items.Location, Win32.MenuFlags.MF_BYPOSITION, bitmap2.GetHbitmap(), bitmap2.GetHbitmap());
                     }
                     continue;
                 }
@@ -87,8 +86,8 @@ namespace ShellHelper
                     continue;
                 }
                 items.Container = parentMenu;
-                // Only plain leaves under a submenu are registered as commands; Location must be
-                // unique across the tree, or Hashtable.Add throws on the duplicate key.
+                // Location must be unique across the tree, or Hashtable.Add throws on the
+                // duplicate key.
                 Win32.AppendMenu(parentMenu, Win32.MenuFlags.MF_BYCOMMAND, (IntPtr) (items.Location + this.basePosition), items.Text);
                 this.hsIDCommand.Add(items.Location, items);
                 if (items.Icon != null)

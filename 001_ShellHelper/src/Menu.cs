@@ -43,7 +43,7 @@ namespace ShellHelper
             }
             if (str2 != "")
             {
-                string fileName = '"' + str2 + '"';
+                string fileName = str2;
                 // Gives the converter -f and the quoted path of the list file, e.g.  -f
                 // "C:\...\tmp1A.tmp".
                 string[] args = new string[] { " -f ", "\"", path, "\"" };
