@@ -50,8 +50,10 @@ Module Program
                 Continue For
             End If
             Dim picture As Image
+            Dim size As Size
             Try
                 picture = decoder.Decode(file)
+                If picture IsNot Nothing Then size = picture.Size
             Catch ex As Exception
                 Console.WriteLine("{0}: Decode failed ({1})", file, ex.Message)
                 Continue For
@@ -60,7 +62,7 @@ Module Program
                 Console.WriteLine("{0}: Decode failed (Nothing)", file)
                 Continue For
             End If
-            Console.WriteLine("{0}: {1} {2}x{3}", file, DirectCast(decoder, IFormat).Name, picture.Width, picture.Height)
+            Console.WriteLine("{0}: {1} {2}x{3}", file, DirectCast(decoder, IFormat).Name, size.Width, size.Height)
             If encoder IsNot Nothing Then
                 Dim target As String = Path.Combine(If(folder, Path.GetDirectoryName(file)), Path.GetFileNameWithoutExtension(file) & "." & extension)
                 Console.WriteLine("  -> {0}: {1} Encode returned {2}", target, encoder.Name, encoder.Encode(target, picture))
