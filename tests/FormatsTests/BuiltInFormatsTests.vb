@@ -21,8 +21,8 @@ Public Class BuiltInFormatsTests
         Return path
     End Function
 
-    ''' <summary>The option page's control of that name, or its first control of that type.</summary>
-    Private Shared Function Find(Of T As Control)(ByVal format As IEncoder, Optional ByVal name As String = Nothing) As T
+    ''' <summary>The option page's control of that name.</summary>
+    Private Shared Function Find(Of T As Control)(ByVal format As IEncoder, ByVal name As String) As T
         Dim page As UserControl = format.EncoderOptionsPage
         Return page.Controls.Find(name, True).OfType(Of T)().Single()
     End Function

@@ -75,12 +75,4 @@ Module Files
         Return New Byte() {CByte(value >> 24 And 255), CByte(value >> 16 And 255), CByte(value >> 8 And 255), CByte(value And 255)}
     End Function
 
-    Function Filled(ByVal count As Integer, ByVal value As Byte) As Byte()
-        Dim result(count - 1) As Byte
-        For i As Integer = 0 To count - 1
-            result(i) = value
-        Next
-        Return result
-    End Function
-
 End Module

@@ -25,17 +25,7 @@ namespace ShellHelperTests
 
         public void Dispose()
         {
-            using (RegistryKey key = Registry.LocalMachine.CreateSubKey(@"Software\BIPC\Paths"))
-            {
-                if (this.savedConverter == null)
-                {
-                    key.DeleteValue("BIP", false);
-                }
-                else
-                {
-                    key.SetValue("BIP", this.savedConverter);
-                }
-            }
+            SetConverter((string) this.savedConverter);
         }
 
         private string[] Files(int count)
