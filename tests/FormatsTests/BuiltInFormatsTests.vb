@@ -94,7 +94,7 @@ Public Class BuiltInFormatsTests
         AssertColor(Color.Blue, New Bitmap(DecodeAndEncode(gif, ImageFormat.Gif, ".gif")).GetPixel(3, 1), 8)
         Find(Of ComboBoxEx)(gif, "UcePalette").SelectedIndex = 0
         Find(Of ComboBoxEx)(gif, "UceMaxColors").SelectedIndex = 7
-        Assert.InRange(Colours(DecodeAndEncode(gif, ImageFormat.Gif, ".gif")).Count, 1, 2)
+        Assert.Equal(2, Colours(DecodeAndEncode(gif, ImageFormat.Gif, ".gif")).Count)
         Find(Of ComboBoxEx)(gif, "UceMaxColors").SelectedIndex = 0
         Find(Of CheckBoxX)(gif, "CbTransparent").Checked = True
         Find(Of ColorPickerButton)(gif, "CP").SelectedColor = Color.Gray

@@ -1,9 +1,9 @@
 Namespace Quantizers
 
     ''' <summary>
-    ''' Makes an adaptive palette of at most maxColors colours for a picture (median cut over its
-    ''' colours, each channel kept to its top maxColorBits bits) and returns the picture in it as an
-    ''' 8-bit indexed Bitmap with a 256-entry palette.
+    ''' Makes an adaptive palette of at most maxColors + 1 colours (maxColors is the highest palette
+    ''' index; 256 at most) for a picture (median cut over its colours, each channel kept to its top
+    ''' maxColorBits bits) and returns the picture in it as an 8-bit indexed Bitmap with a 256-entry palette.
     ''' </summary>
     Public Class ColorQuantizer
 
@@ -11,7 +11,7 @@ Namespace Quantizers
         Private ReadOnly mMask As Integer
 
         Public Sub New(ByVal maxColors As Integer, ByVal maxColorBits As Integer)
-            mMaxColors = Math.Max(1, Math.Min(256, maxColors))
+            mMaxColors = Math.Max(1, Math.Min(256, maxColors + 1))
             mMask = ((&HFF << (8 - Math.Max(1, Math.Min(8, maxColorBits)))) And &HFF) * &H10101
         End Sub
 
