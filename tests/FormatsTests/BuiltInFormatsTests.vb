@@ -75,7 +75,11 @@ Public Class BuiltInFormatsTests
         Assert.Equal(6, File.ReadAllBytes(DecodeAndEncode(png, ImageFormat.Png, ".png"))(25))
         Find(Of CheckBoxX)(png, "cb24").Checked = True
         Assert.False(Find(Of CheckBoxX)(png, "cb32").Checked)
-        Assert.Equal(2, File.ReadAllBytes(DecodeAndEncode(png, ImageFormat.Png, ".png"))(25))
+        ' A JPEG opened here has no resolution (0 dpi).
+        Dim folder As String = Files.Folder()
+        Picture().Save(IO.Path.Combine(folder, "made.jpg"), ImageFormat.Jpeg)
+        Assert.True(png.Encode(IO.Path.Combine(folder, "rgb.png"), New Jpeg().Decode(IO.Path.Combine(folder, "made.jpg"))))
+        Assert.Equal(2, File.ReadAllBytes(IO.Path.Combine(folder, "rgb.png"))(25))
         Find(Of CheckBoxX)(png, "cb8").Checked = True
         Dim saved As String = DecodeAndEncode(png, ImageFormat.Png, ".png")
         Assert.Equal(3, File.ReadAllBytes(saved)(25))

@@ -49,7 +49,7 @@ Namespace Formats
             mImage = quantizer.Quantize(Image)
           Case Codecs.BitDepth.Bits24
             mImage = New Bitmap(Image.Width, Image.Height, PixelFormat.Format24bppRgb)
-            CType(mImage, Bitmap).SetResolution(Image.HorizontalResolution, Image.VerticalResolution)
+            If Image.HorizontalResolution > 0 AndAlso Image.VerticalResolution > 0 Then CType(mImage, Bitmap).SetResolution(Image.HorizontalResolution, Image.VerticalResolution)
             Dim g As Graphics = Graphics.FromImage(mImage)
             g.CompositingMode = CompositingMode.SourceCopy
             g.DrawImage(Image, New Rectangle(0, 0, Image.Width, Image.Height))
