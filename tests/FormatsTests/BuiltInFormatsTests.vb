@@ -107,6 +107,9 @@ Public Class BuiltInFormatsTests
         Assert.True(options.UseTransparency)
         Assert.Equal(Color.Gray, options.TransparentColor)
         DecodeAndEncode(gif, ImageFormat.Gif, ".gif")
+        ' "None" saves the picture as it is; a 32-bit picture has no palette entries to make transparent.
+        Find(Of ComboBoxEx)(gif, "UcePalette").SelectedIndex = 2
+        Assert.True(gif.Encode(IO.Path.Combine(Files.Folder(), "none.gif"), Picture()))
     End Sub
 
     ''' <summary>The colours of the Windows palette that the dithering quantizer uses.</summary>
@@ -148,16 +151,21 @@ Public Class BuiltInFormatsTests
     End Function
 
     <Fact>
-    Public Sub WmfAndEmfOpenAndSave()
+    Public Sub WmfAndEmfOpenButWriteNoOtherFormatUnderTheirName()
         Dim picture As Image = DecodeBytes(New Formats.Wmf(), "made.wmf", Wmf())
         Assert.Equal(New Size(150, 75), picture.Size)
         AssertColor(Color.Red, CType(picture, Bitmap).GetPixel(2, 2))
-        Assert.True(New Formats.Wmf().Encode(IO.Path.Combine(Files.Folder(), "saved.wmf"), picture))
+        ' No metafile encoder is installed, so Encode fails and writes nothing.
+        Dim saved As String = IO.Path.Combine(Files.Folder(), "saved.wmf")
+        Assert.False(New Formats.Wmf().Encode(saved, picture))
+        Assert.False(File.Exists(saved))
         Dim emf As Byte() = Bytes(1, 88, 0, 0, 99, 49, 0, 0, 2646, 1323, &H464D4520, &H10000, 168, 5, LE16(2), LE16(0), 0, 0, 0, 1024, 768, 320, 240,
                                   39, 24, 1, 0, &HFF, 0, 37, 12, 1, 43, 24, 0, 0, 100, 50, 14, 20, 0, 16, 20)
         picture = DecodeBytes(New Emf(), "made.emf", emf)
         Assert.NotNull(picture)
-        Assert.True(New Emf().Encode(IO.Path.Combine(Files.Folder(), "saved.emf"), picture))
+        saved = IO.Path.Combine(Files.Folder(), "saved.emf")
+        Assert.False(New Emf().Encode(saved, picture))
+        Assert.False(File.Exists(saved))
     End Sub
 
     <Fact>

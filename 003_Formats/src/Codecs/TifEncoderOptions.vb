@@ -12,6 +12,7 @@ Namespace Codecs
       End Get
       Set(ByVal value As BitDepth)
         mBitDepth = value
+        RaiseEvent OptionsChanged()
       End Set
     End Property
 

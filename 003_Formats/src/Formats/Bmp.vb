@@ -39,14 +39,14 @@ Namespace Formats
     Public Function Encode(ByVal FileName As String, ByVal Image As Image) As Boolean Implements IEncoder.Encode
       Try
         If _EncoderOptions.BitDepth = BmpEncoderOptions.BmpBitDepth.Bits8 Then
-          Dim ms As New MemoryStream()
+          Using ms As New MemoryStream()
 
-          Image.Save(ms, ImageFormat.Gif)
-          Dim bm As New Bitmap(ms)
+            Image.Save(ms, ImageFormat.Gif)
+            Using bm As New Bitmap(ms)
 
-          bm.Save(FileName, ImageFormat.Bmp)
-          ms.Close()
-          bm.Dispose()
+              bm.Save(FileName, ImageFormat.Bmp)
+            End Using
+          End Using
         Else
           Image.Save(FileName, ImageFormat.Bmp)
         End If

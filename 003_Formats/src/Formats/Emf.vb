@@ -36,7 +36,8 @@ Public Class Emf
 
     Public Function Encode(ByVal Filename As String, ByVal Image As System.Drawing.Image) As Boolean Implements IEncoder.Encode
         Try
-            Image.Save(Filename, Imaging.ImageFormat.Emf)
+            ' GDI+ has no EMF encoder: FindEncoder returns Nothing, so Save throws and Encode returns False.
+            Image.Save(Filename, Codecs.ImageHelpers.FindEncoder("image/x-emf"), Nothing)
             Return True
         Catch
             Return False

@@ -20,7 +20,11 @@ Public Class Gif
         Dim fs As FileStream
         Try
             fs = New FileStream(Filename, FileMode.Open, FileAccess.Read, FileShare.Read)
-            Nbm = New Bitmap(fs)
+            ' The bitmap reads its stream for as long as it lives, so it gets a copy in memory.
+            Dim ms As New MemoryStream()
+            fs.CopyTo(ms)
+            ms.Position = 0
+            Nbm = New Bitmap(ms)
             fs.Close()
             fs.Dispose()
             Return Nbm
@@ -67,7 +71,7 @@ Public Class Gif
             Select Case _Options.Quantization
                 Case QualityLevel.High
                     segImage = Nbm
-                    idxMax = 255
+                    idxMax = Nbm.Palette.Entries.Length - 1
                 Case QualityLevel.Medium
                     Dim dt As New Quantizers.DitheringQuantizer()
                     segImage = dt.Quantize(Nbm)
@@ -77,8 +81,8 @@ Public Class Gif
                     segImage = th.Quantize(Nbm)
                     idxMax = _Options.ColorCount - 1
             End Select
-            ' Set the options
-            If _Options.UseTransparency Then
+            ' Set the options; a picture saved as it is may have no palette (32-bit) to set them on
+            If _Options.UseTransparency AndAlso idxMax >= 0 Then
                 segImage.Palette = _GetStandardPaletteForAlpha(segImage.Palette, idxMax, _Options.TransparentColor)
             End If
             ' Save

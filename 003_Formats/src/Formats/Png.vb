@@ -62,6 +62,7 @@ Namespace Formats
 
         Dim codec As ImageCodecInfo = Codecs.ImageHelpers.FindEncoder("image/png")
         mImage.Save(FileName, codec, ep)
+        If mImage IsNot Image Then mImage.Dispose()
 
         Return True
       Catch

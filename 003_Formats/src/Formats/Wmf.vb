@@ -36,7 +36,8 @@ Public Class Wmf
 
     Public Function Encode(ByVal Filename As String, ByVal Image As System.Drawing.Image) As Boolean Implements IEncoder.Encode
         Try
-            Image.Save(Filename, Imaging.ImageFormat.Wmf)
+            ' GDI+ has no WMF encoder: FindEncoder returns Nothing, so Save throws and Encode returns False.
+            Image.Save(Filename, Codecs.ImageHelpers.FindEncoder("image/x-wmf"), Nothing)
             Return True
         Catch
             Return False
