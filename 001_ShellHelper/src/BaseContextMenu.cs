@@ -11,6 +11,7 @@ namespace ShellHelper
     {
         private bool allowMultiSelect = true;
         private int basePosition;
+        private ArrayList bitmaps = new ArrayList();
         private int currentPosition;
         private Win32.IDataObject dataObject;
         private uint drop;
@@ -23,6 +24,16 @@ namespace ShellHelper
         {
             this.drop = 0;
             this.AssembleMenu();
+        }
+
+        ~BaseContextMenu()
+        {
+            // A menu does not delete its items' bitmaps; they are deleted once the shell has
+            // released the handler, and with it the menu.
+            foreach (IntPtr bitmap in this.bitmaps)
+            {
+                Win32.DeleteObject(bitmap);
+            }
         }
 
         public bool AddMenu(MenuItems parentMenu, MenuItems childMenu)
@@ -60,9 +71,11 @@ namespace ShellHelper
                     {
                         Bitmap icon = items.Icon;
                         // SetMenuItemBitmaps is given one bitmap for both the checked and the
-                        // unchecked state. GetHbitmap makes a new GDI handle on every call, and
-                        // those handles are kept by the menu.
-                        Win32.SetMenuItemBitmaps(parentMenu, items.Location, Win32.MenuFlags.MF_BYPOSITION, icon.GetHbitmap(), icon.GetHbitmap());
+                        // unchecked state. GetHbitmap makes a new GDI handle on every call, which
+                        // the menu does not own: bitmaps keeps it for the finalizer to delete.
+                        IntPtr hbitmap = icon.GetHbitmap();
+                        this.bitmaps.Add(hbitmap);
+                        Win32.SetMenuItemBitmaps(parentMenu, items.Location, Win32.MenuFlags.MF_BYPOSITION, hbitmap, hbitmap);
                     }
                     continue;
                 }
@@ -76,7 +89,9 @@ namespace ShellHelper
                     if (items.Icon != null)
                     {
                         Bitmap bitmap2 = items.Icon;
-                        Win32.SetMenuItemBitmaps(parentMenu, items.Location, Win32.MenuFlags.MF_BYPOSITION, bitmap2.GetHbitmap(), bitmap2.GetHbitmap());
+                        IntPtr hbitmap = bitmap2.GetHbitmap();
+                        this.bitmaps.Add(hbitmap);
+                        Win32.SetMenuItemBitmaps(parentMenu, items.Location, Win32.MenuFlags.MF_BYPOSITION, hbitmap, hbitmap);
                     }
                     continue;
                 }
@@ -93,7 +108,9 @@ namespace ShellHelper
                 if (items.Icon != null)
                 {
                     Bitmap bitmap3 = items.Icon;
-                    Win32.SetMenuItemBitmaps(parentMenu, items.Location + this.basePosition, Win32.MenuFlags.MF_BYCOMMAND, bitmap3.GetHbitmap(), bitmap3.GetHbitmap());
+                    IntPtr hbitmap = bitmap3.GetHbitmap();
+                    this.bitmaps.Add(hbitmap);
+                    Win32.SetMenuItemBitmaps(parentMenu, items.Location + this.basePosition, Win32.MenuFlags.MF_BYCOMMAND, hbitmap, hbitmap);
                 }
             }
         }
@@ -105,6 +122,9 @@ namespace ShellHelper
             // InvokeCommand receives the offset back, which is why hsIDCommand is keyed by
             // Location alone.
             this.basePosition = (int) idCmdFirst;
+            // A second call on the same handler builds the menu afresh.
+            this.currentPosition = 0;
+            this.hsIDCommand.Clear();
             // Items are added for a normal menu or an Explorer-tree menu; when Explorer asks for
             // verbs only, default only or no verbs, nothing is added unless CMF_EXPLORE is also
             // set.

@@ -23,6 +23,8 @@ namespace ShellHelper
             }
             catch
             {
+                // Nothing was registered: the caller (regasm) reports the failure.
+                throw;
             }
         }
 

@@ -90,6 +90,9 @@ namespace ShellHelper
         [DllImport("user32", EntryPoint="SetMenuItemBitmaps")]
         internal static extern bool SetMenuItemBitmaps(HMenu hmenu, int position, MenuFlags uflags, IntPtr hBitmapUnchecked, IntPtr hBitmapChecked);
 
+        [DllImport("gdi32", EntryPoint="DeleteObject")]
+        internal static extern bool DeleteObject(IntPtr hObject);
+
         internal enum CLIPFORMAT : uint
         {
             CF_BITMAP = 2,

@@ -94,6 +94,10 @@ namespace ShellHelperTests
             string expected = "\"&Batch Convert\" (submenu, bitmap)\n    \" &Batch Convert...\" (command 101, bitmap)\n";
             Assert.Equal(expected, Shell.Describe(Shell.RightClick(new Menu(), this.Files(1))).Replace("\r", ""));
             Assert.Equal(expected, Shell.Describe(Shell.RightClick(new Menu(), this.Files(3))).Replace("\r", ""));
+            // The shell may ask the same handler for its menu again.
+            Menu again = new Menu();
+            Shell.RightClick(again, this.Files(1));
+            Assert.Equal(expected, Shell.Describe(Shell.RightClick(again, this.Files(1))).Replace("\r", ""));
         }
 
         [Fact]
