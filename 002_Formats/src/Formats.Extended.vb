@@ -389,7 +389,7 @@ Public Class Sgi
 
     ReadOnly Property IsVector As Boolean Implements IFormat.IsVector
         Get
-            Return True
+            Return False
         End Get
     End Property
 
