@@ -71,10 +71,8 @@ namespace ShellHelper
                     {
                         Bitmap icon = items.Icon;
                         // SetMenuItemBitmaps is given one bitmap for both the checked and the
-                        // unchecked state. GetHbitmap makes a new GDI handle on every call, which
-                        // the menu does not own: bitmaps keeps it for the finalizer to delete.
-                        IntPtr hbitmap = icon.GetHbitmap();
-                        this.bitmaps.Add(hbitmap);
+                        // unchecked state.
+                        IntPtr hbitmap = this.MenuBitmap(icon);
                         Win32.SetMenuItemBitmaps(parentMenu, items.Location, Win32.MenuFlags.MF_BYPOSITION, hbitmap, hbitmap);
                     }
                     continue;
@@ -89,8 +87,7 @@ namespace ShellHelper
                     if (items.Icon != null)
                     {
                         Bitmap bitmap2 = items.Icon;
-                        IntPtr hbitmap = bitmap2.GetHbitmap();
-                        this.bitmaps.Add(hbitmap);
+                        IntPtr hbitmap = this.MenuBitmap(bitmap2);
                         Win32.SetMenuItemBitmaps(parentMenu, items.Location, Win32.MenuFlags.MF_BYPOSITION, hbitmap, hbitmap);
                     }
                     continue;
@@ -108,11 +105,21 @@ namespace ShellHelper
                 if (items.Icon != null)
                 {
                     Bitmap bitmap3 = items.Icon;
-                    IntPtr hbitmap = bitmap3.GetHbitmap();
-                    this.bitmaps.Add(hbitmap);
+                    IntPtr hbitmap = this.MenuBitmap(bitmap3);
                     Win32.SetMenuItemBitmaps(parentMenu, items.Location + this.basePosition, Win32.MenuFlags.MF_BYCOMMAND, hbitmap, hbitmap);
                 }
             }
+        }
+
+        /// <summary>
+        /// A new GDI bitmap of the icon. The menu does not own it, so it is kept in bitmaps for the
+        /// finalizer to delete.
+        /// </summary>
+        private IntPtr MenuBitmap(Bitmap icon)
+        {
+            IntPtr hbitmap = icon.GetHbitmap();
+            this.bitmaps.Add(hbitmap);
+            return hbitmap;
         }
 
         public abstract void AssembleMenu();
