@@ -18,7 +18,7 @@ namespace ShellHelper
         private string[] _files;
         private Hashtable hsIDCommand = new Hashtable();
         private MenuItems menus = new MenuItems();
-        private IntPtr roolIntPtr;
+        private IntPtr rootMenuHandle;
 
         public BaseContextMenu()
         {
@@ -38,7 +38,7 @@ namespace ShellHelper
 
         public bool AddMenu(MenuItems parentMenu, MenuItems childMenu)
         {
-            bool flag = false;
+            bool added = false;
             try
             {
                 MenuItems foundMenu = null;
@@ -47,13 +47,13 @@ namespace ShellHelper
                 {
                     childMenu.Parent = foundMenu;
                     foundMenu.Add(childMenu);
-                    flag = true;
+                    added = true;
                 }
             }
             catch (Exception)
             {
             }
-            return flag;
+            return added;
         }
 
         private void BuildMenus(Win32.HMenu parentMenu, MenuItems menuItems)
@@ -69,25 +69,23 @@ namespace ShellHelper
                     Win32.InsertMenu(parentMenu, items.Location, Win32.MenuFlags.MF_POPUP | Win32.MenuFlags.MF_BYPOSITION, newMenu.handle, items.Text);
                     if (items.Icon != null)
                     {
-                        Bitmap icon = items.Icon;
                         // SetMenuItemBitmaps is given one bitmap for both the checked and the
                         // unchecked state.
-                        IntPtr hbitmap = this.MenuBitmap(icon);
+                        IntPtr hbitmap = this.MenuBitmap(items.Icon);
                         Win32.SetMenuItemBitmaps(parentMenu, items.Location, Win32.MenuFlags.MF_BYPOSITION, hbitmap, hbitmap);
                     }
                     continue;
                 }
                 // A leaf placed straight on the shell's own menu is inserted as a command at its
                 // Location, its ID registered in hsIDCommand so that clicking it runs its Click.
-                if (this.roolIntPtr == parentMenu.handle)
+                if (this.rootMenuHandle == parentMenu.handle)
                 {
                     this.hsIDCommand.Add(items.Location, items);
                     Win32.InsertMenu(parentMenu, items.Location, Win32.MenuFlags.MF_BYPOSITION, (IntPtr) (items.Location + this.basePosition), items.Text);
                     items.Container = parentMenu;
                     if (items.Icon != null)
                     {
-                        Bitmap bitmap2 = items.Icon;
-                        IntPtr hbitmap = this.MenuBitmap(bitmap2);
+                        IntPtr hbitmap = this.MenuBitmap(items.Icon);
                         Win32.SetMenuItemBitmaps(parentMenu, items.Location, Win32.MenuFlags.MF_BYPOSITION, hbitmap, hbitmap);
                     }
                     continue;
@@ -104,8 +102,7 @@ namespace ShellHelper
                 this.hsIDCommand.Add(items.Location, items);
                 if (items.Icon != null)
                 {
-                    Bitmap bitmap3 = items.Icon;
-                    IntPtr hbitmap = this.MenuBitmap(bitmap3);
+                    IntPtr hbitmap = this.MenuBitmap(items.Icon);
                     Win32.SetMenuItemBitmaps(parentMenu, items.Location + this.basePosition, Win32.MenuFlags.MF_BYCOMMAND, hbitmap, hbitmap);
                 }
             }
@@ -139,11 +136,11 @@ namespace ShellHelper
             {
                 // Index uint.MaxValue with a null buffer asks DragQueryFile for the number of
                 // dropped files rather than a path.
-                uint cch = Win32.DragQueryFile(new IntPtr(this.drop), uint.MaxValue, null, 0);
-                this.roolIntPtr = hMenu.handle;
+                uint fileCount = Win32.DragQueryFile(new IntPtr(this.drop), uint.MaxValue, null, 0);
+                this.rootMenuHandle = hMenu.handle;
                 // With multi-select off the entry appears only for exactly one file; with it on,
                 // for one or more. Zero files adds nothing.
-                if ((!this.AllowMultiSelect && (cch == 1)) || ((cch > 0) && this.AllowMultiSelect))
+                if ((!this.AllowMultiSelect && (fileCount == 1)) || ((fileCount > 0) && this.AllowMultiSelect))
                 {
                     this.BuildMenus(hMenu, this.menus);
                 }
@@ -192,18 +189,18 @@ namespace ShellHelper
                     // The HDROP handle is kept so that QueryContextMenu can count the files again
                     // later.
                     this.drop = medium.hGlobal;
-                    uint cch = Win32.DragQueryFile(new IntPtr((long) medium.hGlobal), uint.MaxValue, null, 0);
-                    this._files = new string[cch];
-                    for (int i = 0; i < cch; i++)
+                    uint fileCount = Win32.DragQueryFile(new IntPtr(medium.hGlobal), uint.MaxValue, null, 0);
+                    this._files = new string[fileCount];
+                    for (int i = 0; i < fileCount; i++)
                     {
                         // Each path is read into a buffer of 2048 characters; DragQueryFile
                         // returns the copied length, used to trim the string. A zero length leaves
                         // that slot null.
                         StringBuilder lpszFile = new StringBuilder(0x800);
-                        uint num3 = Win32.DragQueryFile(new IntPtr((long) medium.hGlobal), (uint) i, lpszFile, 0x800);
-                        if (num3 > 0)
+                        uint length = Win32.DragQueryFile(new IntPtr(medium.hGlobal), (uint) i, lpszFile, 0x800);
+                        if (length > 0)
                         {
-                            this._files[i] = lpszFile.ToString().Substring(0, (int) num3);
+                            this._files[i] = lpszFile.ToString().Substring(0, (int) length);
                         }
                     }
                 }
@@ -262,10 +259,9 @@ namespace ShellHelper
 
         public bool InsertMenu(MenuItems menus)
         {
-            bool flag = false;
             this.menus.Add(menus);
             menus.Parent = this.menus;
-            return flag;
+            return false;
         }
     }
 }

@@ -35,8 +35,7 @@ namespace ShellHelper
         {
             get
             {
-                object obj2 = ResourceManager.GetObject("fx_main2", resourceCulture);
-                return (Bitmap) obj2;
+                return (Bitmap) ResourceManager.GetObject("fx_main2", resourceCulture);
             }
         }
 
@@ -47,8 +46,7 @@ namespace ShellHelper
             {
                 if (object.ReferenceEquals(resourceMan, null))
                 {
-                    ResourceManager manager = new ResourceManager("ShellHelper.Icons", typeof(Icons).Assembly);
-                    resourceMan = manager;
+                    resourceMan = new ResourceManager("ShellHelper.Icons", typeof(Icons).Assembly);
                 }
                 return resourceMan;
             }

@@ -32,22 +32,20 @@ namespace ShellHelper
             writer.Close();
             stream.Close();
             stream.Dispose();
-            string str2 = "";
+            string converterPath = "";
             // The converter's path is read from HKLM; if the key or value is missing or empty,
             // nothing is started.
             RegistryKey key = Registry.LocalMachine.OpenSubKey(@"Software\BIPC\Paths", RegistryKeyPermissionCheck.ReadSubTree);
             if (key != null)
             {
-                str2 = (string) key.GetValue("BIP", "");
+                converterPath = (string) key.GetValue("BIP", "");
                 key.Close();
             }
-            if (str2 != "")
+            if (converterPath != "")
             {
-                string fileName = str2;
                 // Gives the converter -f and the quoted path of the list file, e.g.  -f
                 // "C:\...\tmp1A.tmp".
-                string[] args = new string[] { " -f ", "\"", path, "\"" };
-                System.Diagnostics.Process.Start(fileName, string.Concat(args));
+                System.Diagnostics.Process.Start(converterPath, " -f \"" + path + "\"");
             }
         }
 
@@ -64,11 +62,11 @@ namespace ShellHelper
 
         public override void AssembleMenu()
         {
-            string str = "Batch Convert";
+            string caption = "Batch Convert";
             // A top-level popup at position 0 holding one command at Location 1. The leading &
             // makes B the access key.
-            MenuItems parentMenu = new MenuItems("&" + str, 0, false, Icons.fx_main2, true, "");
-            MenuItems childMenu = new MenuItems(" &" + str + "...", 1, false, Icons.fx_main2, true, "do");
+            MenuItems parentMenu = new MenuItems("&" + caption, 0, false, Icons.fx_main2, true, "");
+            MenuItems childMenu = new MenuItems(" &" + caption + "...", 1, false, Icons.fx_main2, true, "do");
             childMenu.Click += new MenuItems.MenuClickHandler(this.mnu_Click);
             base.InsertMenu(parentMenu);
             base.AddMenu(parentMenu, childMenu);

@@ -163,7 +163,7 @@ namespace ShellHelper
         internal interface IDataObject
         {
             [PreserveSig]
-            int GetData(ref Win32.FORMATETC a, ref Win32.STGMEDIUM b);
+            int GetData(ref Win32.FORMATETC format, ref Win32.STGMEDIUM medium);
             [PreserveSig]
             void GetDataHere(int a, ref Win32.STGMEDIUM b);
             [PreserveSig]
