@@ -50,12 +50,12 @@ Friend Class EncoderOptionsData
 
     Public Sub New()
     End Sub
-    Public Sub New(ByVal Porg As Integer)
-        _ColorCount = Porg
+    Public Sub New(ByVal colorCount As Integer)
+        _ColorCount = colorCount
     End Sub
-    Public Sub New(ByVal isTransparent As Boolean, ByVal Porg As Integer)
+    Public Sub New(ByVal isTransparent As Boolean, ByVal colorCount As Integer)
         _UseTransparency = isTransparent
-        _ColorCount = Porg
+        _ColorCount = colorCount
     End Sub
 End Class
 End Namespace

@@ -6,22 +6,22 @@ Friend Module ImageHelpers
     Friend Function LoadImage(ByVal Filename As String) As Image
         Dim Result As Bitmap
         Dim ResultClone As Bitmap
-        Dim memStream As System.IO.FileStream
+        Dim fileStream As FileStream
         Dim Failed As Boolean = False
         Try
-            memStream = New FileStream(Filename, FileMode.Open, FileAccess.Read, FileShare.Read)
-            Result = New Bitmap(memStream)
+            fileStream = New FileStream(Filename, FileMode.Open, FileAccess.Read, FileShare.Read)
+            Result = New Bitmap(fileStream)
             ResultClone = CType(Result.Clone, Bitmap)
-            memStream.Close()
-            memStream.Dispose()
-            memStream = Nothing
+            fileStream.Close()
+            fileStream.Dispose()
+            fileStream = Nothing
             Result.Dispose()
             Return ResultClone
         Catch
             Failed = True
-            If Not memStream Is Nothing Then
-                memStream.Close()
-                memStream.Dispose()
+            If Not fileStream Is Nothing Then
+                fileStream.Close()
+                fileStream.Dispose()
             End If
             If Not Result Is Nothing Then
                 Result.Dispose()
@@ -51,10 +51,10 @@ Friend Module ImageHelpers
         Return Nothing
 
     End Function
-    Friend Function CreatePalette(ByVal BitDepth As Integer) As ColorPalette
+    Friend Function CreatePalette(ByVal ColorCount As Integer) As ColorPalette
         Dim tmpForm As PixelFormat = PixelFormat.Format1bppIndexed
-        If BitDepth > 2 Then tmpForm = PixelFormat.Format4bppIndexed
-        If BitDepth > 16 Then tmpForm = PixelFormat.Format8bppIndexed
+        If ColorCount > 2 Then tmpForm = PixelFormat.Format4bppIndexed
+        If ColorCount > 16 Then tmpForm = PixelFormat.Format8bppIndexed
         Dim tmpBmp As New Bitmap(1, 1, tmpForm)
         Dim tmpPal As Imaging.ColorPalette
         tmpPal = tmpBmp.Palette

@@ -8,8 +8,7 @@ Namespace Formats
     Implements IFormat, IEncoder, IDecoder
 
     Public Function Decode(ByVal FileName As String) As Image Implements IDecoder.Decode
-      Dim m As Image = Codecs.ImageHelpers.LoadImage(FileName)
-      Return m
+      Return Codecs.ImageHelpers.LoadImage(FileName)
     End Function
 
     Public ReadOnly Property DefaultExtension() As String Implements IFormat.DefaultExtension

@@ -35,7 +35,7 @@ Namespace Formats
       mCtor = False
     End Sub
 
-    Private Sub PngBitDepth_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles EightBitOption.CheckedChanged
+    Private Sub EightBitOption_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles EightBitOption.CheckedChanged
       If mInitializing = False AndAlso mCtor = False Then
         If EightBitOption.Checked = True Then
           mEncoderOptions.Format = Codecs.BitDepth.Bits8
@@ -43,7 +43,7 @@ Namespace Formats
       End If
     End Sub
 
-    Private Sub cb24_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TwentyFourBitOption.CheckedChanged
+    Private Sub TwentyFourBitOption_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TwentyFourBitOption.CheckedChanged
       If mInitializing = False AndAlso mCtor = False Then
         If TwentyFourBitOption.Checked = True Then
           mEncoderOptions.Format = Codecs.BitDepth.Bits24
@@ -51,7 +51,7 @@ Namespace Formats
       End If
     End Sub
 
-    Private Sub cb32_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ThirtyTwoBitOption.CheckedChanged
+    Private Sub ThirtyTwoBitOption_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ThirtyTwoBitOption.CheckedChanged
       If mInitializing = False AndAlso mCtor = False Then
         If ThirtyTwoBitOption.Checked = True Then
           mEncoderOptions.Format = Codecs.BitDepth.Bits32

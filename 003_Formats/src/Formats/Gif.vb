@@ -10,9 +10,7 @@ Public Class Gif
     Private _Options As New EncoderOptionsData()
     Private _OptionsPage As New GifEncoderOptionsPage()
     Public Sub New()
-        Dim encoderOptions As IEncoderOptions = _Options
-        _OptionsPage.Prepare(encoderOptions)
-        _Options = DirectCast(encoderOptions, EncoderOptionsData)
+        _OptionsPage.Prepare(_Options)
     End Sub
 
     Public Function Decode(ByVal Filename As String) As System.Drawing.Image Implements IDecoder.Decode
@@ -63,47 +61,47 @@ Public Class Gif
             Return "GIF"
         End Get
     End Property
-    Public Function Encode(ByVal FileName As String, ByVal Nbm As System.Drawing.Image) As Boolean Implements IEncoder.Encode
+    Public Function Encode(ByVal FileName As String, ByVal Image As System.Drawing.Image) As Boolean Implements IEncoder.Encode
         Try
             ' Encode
             Dim idxMax As Integer
-            Dim segImage As Image
+            Dim outputImage As Image
             Select Case _Options.Quantization
                 Case QualityLevel.High
-                    segImage = Nbm
-                    idxMax = Nbm.Palette.Entries.Length - 1
+                    outputImage = Image
+                    idxMax = Image.Palette.Entries.Length - 1
                 Case QualityLevel.Medium
-                    Dim dt As New Quantizers.DitheringQuantizer()
-                    segImage = dt.Quantize(Nbm)
+                    Dim ditherer As New Quantizers.DitheringQuantizer()
+                    outputImage = ditherer.Quantize(Image)
                     idxMax = 255
                 Case QualityLevel.Low
-                    Dim th As New Quantizers.ColorQuantizer(_Options.ColorCount - 1, 8)
-                    segImage = th.Quantize(Nbm)
+                    Dim quantizer As New Quantizers.ColorQuantizer(_Options.ColorCount - 1, 8)
+                    outputImage = quantizer.Quantize(Image)
                     idxMax = _Options.ColorCount - 1
             End Select
             ' Set the options; a picture saved as it is may have no palette (32-bit) to set them on
             If _Options.UseTransparency AndAlso idxMax >= 0 Then
-                segImage.Palette = _GetStandardPaletteForAlpha(segImage.Palette, idxMax, _Options.TransparentColor)
+                outputImage.Palette = _GetStandardPaletteForAlpha(outputImage.Palette, idxMax, _Options.TransparentColor)
             End If
             ' Save
-            segImage.Save(FileName, ImageFormat.Gif)
+            outputImage.Save(FileName, ImageFormat.Gif)
             Return True
         Catch
             Return False
         End Try
     End Function
-    Private Function _GetStandardPaletteForAlpha(ByRef Nbm As ColorPalette, ByVal MaxIdx As Integer, ByVal TransparentColor As Color) As ColorPalette
+    Private Function _GetStandardPaletteForAlpha(ByRef Palette As ColorPalette, ByVal MaxIdx As Integer, ByVal TransparentColor As Color) As ColorPalette
         Dim CurColor As Color
 
         For i As Integer = 0 To MaxIdx
-            CurColor = Nbm.Entries(i)
+            CurColor = Palette.Entries(i)
             If CurColor.R = TransparentColor.R And CurColor.G = TransparentColor.G And CurColor.B = TransparentColor.B Then
-                Nbm.Entries(i) = Color.FromArgb(0, CurColor.R, CurColor.G, CurColor.B)
+                Palette.Entries(i) = Color.FromArgb(0, CurColor.R, CurColor.G, CurColor.B)
             Else
-                Nbm.Entries(i) = Color.FromArgb(255, CurColor.R, CurColor.G, CurColor.B)
+                Palette.Entries(i) = Color.FromArgb(255, CurColor.R, CurColor.G, CurColor.B)
             End If
         Next
-        Return Nbm
+        Return Palette
     End Function
 
     ReadOnly Property EncoderOptions() As IEncoderOptions Implements IEncoder.EncoderOptions
@@ -114,9 +112,7 @@ Public Class Gif
 
     ReadOnly Property EncoderOptionsPage() As System.Windows.Forms.UserControl Implements IEncoder.EncoderOptionsPage
         Get
-            Dim encoderOptions As IEncoderOptions = _Options
-            _OptionsPage.Prepare(encoderOptions)
-            _Options = DirectCast(encoderOptions, EncoderOptionsData)
+            _OptionsPage.Prepare(_Options)
             Return _OptionsPage
         End Get
     End Property

@@ -43,8 +43,8 @@ Public Class Jpeg
         Try
             Dim eParams As New EncoderParameters(1)
             eParams.Param(0) = New EncoderParameter(System.Drawing.Imaging.Encoder.Quality, _EncoderOptions.Quality)
-            Dim jgpEncoder As ImageCodecInfo = ImageHelpers.FindEncoder("image/jpeg")
-            Image.Save(Filename, jgpEncoder, eParams)
+            Dim jpegEncoder As ImageCodecInfo = ImageHelpers.FindEncoder("image/jpeg")
+            Image.Save(Filename, jpegEncoder, eParams)
             Return True
         Catch
             Return False

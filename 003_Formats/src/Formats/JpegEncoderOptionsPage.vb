@@ -33,7 +33,7 @@ Public Class JpegEncoderOptionsPage
 
     End Sub
 
-    Private Sub IntegerInput2_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles QualityInput.ValueChanged
+    Private Sub QualityInput_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles QualityInput.ValueChanged
         If _SuppressControlEvents Then Exit Sub
         If _UpdatingControls Then Exit Sub
         _UpdatingControls = True

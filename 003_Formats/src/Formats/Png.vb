@@ -43,7 +43,7 @@ Namespace Formats
         Dim mImage As Image
 
         Dim ep As New EncoderParameters(1)
-        Select Case mEileEncoderOptions.Format
+        Select Case mPngEncoderOptions.Format
           Case Codecs.BitDepth.Bits8
             Dim quantizer As New Quantizers.ColorQuantizer(255, 8)
             mImage = quantizer.Quantize(Image)
@@ -58,7 +58,7 @@ Namespace Formats
           Case Codecs.BitDepth.Bits32
             mImage = Image
         End Select
-        ep.Param(0) = New EncoderParameter(Encoder.ColorDepth, CLng(mEileEncoderOptions.Format))
+        ep.Param(0) = New EncoderParameter(Encoder.ColorDepth, CLng(mPngEncoderOptions.Format))
 
         Dim codec As ImageCodecInfo = Codecs.ImageHelpers.FindEncoder("image/png")
         mImage.Save(FileName, codec, ep)
@@ -72,20 +72,20 @@ Namespace Formats
 
     Public ReadOnly Property EncoderOptions() As IEncoderOptions Implements IEncoder.EncoderOptions
       Get
-        Return mEileEncoderOptions
+        Return mPngEncoderOptions
       End Get
     End Property
 
-    Private mEileEncoderOptions As New Codecs.EncoderOptionsHost
+    Private mPngEncoderOptions As New Codecs.EncoderOptionsHost
     Private mPngEncoderOptionsPage As New PngEncoderOptionsPage()
 
     Public Sub New()
-      mPngEncoderOptionsPage.Prepare(mEileEncoderOptions)
+      mPngEncoderOptionsPage.Prepare(mPngEncoderOptions)
     End Sub
 
     Public ReadOnly Property EncoderOptionsPage() As UserControl Implements IEncoder.EncoderOptionsPage
       Get
-        mPngEncoderOptionsPage.Prepare(mEileEncoderOptions)
+        mPngEncoderOptionsPage.Prepare(mPngEncoderOptions)
         Return mPngEncoderOptionsPage
       End Get
     End Property

@@ -7,7 +7,7 @@ Public Class TifEncoderOptionsPage
 
     Private _EncoderOptions As TifEncoderOptions
     Dim _Loading As Boolean = False
-    Dim bCombo As Boolean = True
+    Dim _SuppressComboEvents As Boolean = True
 
     Public Sub Prepare(ByRef Options As IEncoderOptions)
 
@@ -34,18 +34,18 @@ Public Class TifEncoderOptionsPage
             Case BitDepth.Bits24 : ColorCombo.SelectedIndex = 0
             Case Else
                 _Loading = False
-                bCombo = False
+                _SuppressComboEvents = False
                 Return
         End Select
 
         _Loading = False
-        bCombo = False
+        _SuppressComboEvents = False
 
     End Sub
 
 
     Private Sub CompressionCombo_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CompressionCombo.SelectedIndexChanged
-        If bCombo = True Then Return
+        If _SuppressComboEvents = True Then Return
         If _Loading Then Return
         _Loading = True
         Select Case CompressionCombo.SelectedIndex
@@ -60,7 +60,7 @@ Public Class TifEncoderOptionsPage
     End Sub
 
     Private Sub ColorCombo_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ColorCombo.SelectedIndexChanged
-        If bCombo = True Then Return
+        If _SuppressComboEvents = True Then Return
         If _Loading Then Return
         _Loading = True
         Select Case ColorCombo.SelectedIndex
