@@ -4,7 +4,9 @@ Public Class Wmf
 
     Public Function Decode(ByVal Filename As String) As System.Drawing.Image Implements IDecoder.Decode
         Try
-            Return New Bitmap(Image.FromFile(Filename))
+            Using metafile As Image = Image.FromFile(Filename)
+                Return New Bitmap(metafile)
+            End Using
         Catch
             Return Nothing
         End Try
